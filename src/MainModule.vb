@@ -44,9 +44,11 @@ Module MainModule
             Case FUNC_STAGEINIT
                 MakeMap()
                 MakePlayer()
+                MakeEnemy()
                 Func = FUNC_MAIN
             Case FUNC_MAIN
                 MovePlayer()
+                MoveEnemy()
                 DrawGame()
             Case FUNC_CLEAR
                 DrawGame()
@@ -54,12 +56,20 @@ Module MainModule
                     vStage += 1
                     Func = FUNC_STAGEINIT
                 End If
+            Case FUNC_GAMEOVER
+                DrawGameOver()
+                If CountTimer() = DTRUE Then
+                    ErasePlayer()
+                    EraseEnemy()
+                    Func = FUNC_TITLE
+                End If
         End Select
     End Sub
 
     Sub DrawGame()
         DrawMap()
         DrawPlayer()
+        DrawEnemy()
         DrawInfo()
     End Sub
 

@@ -14,6 +14,10 @@ Module MapModule
     Public Const START_X As Integer = 1
     Public Const START_Y As Integer = 1
 
+    ' 敵の開始マス
+    Public Const ENEMY_X As Integer = 18
+    Public Const ENEMY_Y As Integer = 11
+
     ' #: 壁 .: ドット
     ReadOnly sLayout() As String = {
         "####################",

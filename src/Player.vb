@@ -6,9 +6,14 @@ Public Class Player
     Protected fSpeed As Integer = 4
 
     Public Sub New()
-        Handle = DX.LoadGraph("m\player.png")
-        X = START_X * CELL
-        Y = MAP_Y + START_Y * CELL
+        MyClass.New("m\player.png", START_X, START_Y)
+    End Sub
+
+    ' Loads its image and stands on the cell (pX, pY).
+    Protected Sub New(pFile As String, pX As Integer, pY As Integer)
+        Handle = DX.LoadGraph(pFile)
+        X = pX * CELL
+        Y = MAP_Y + pY * CELL
         Revise = DTRUE
     End Sub
 

@@ -3,7 +3,7 @@ Imports Belrimex
 Imports DxLibDLL
 Imports Xunit
 
-' The modules hold the game's state, so the tests stay in one class, which runs them in turn.
+' The modules hold the game's state: one class runs its tests in turn.
 Public Class GameTests
 
     ' Each test starts in stage 1 of a new game.
@@ -26,6 +26,16 @@ Public Class GameTests
         Frames(pFrames)
         DX.Held.Remove(pKey)
     End Sub
+
+    ' Frames until the enemy catches the player, 1000 at most
+    Function FramesToCatch() As Integer
+        Dim vFrames As Integer = 0
+        Do While Func = FUNC_MAIN AndAlso vFrames < 1000
+            DoFunc()
+            vFrames += 1
+        Loop
+        Return vFrames
+    End Function
 
     <Fact>
     Sub TitleStartsOnSpaceAndQuitsOnEscape()
@@ -76,6 +86,32 @@ Public Class GameTests
         ErasePlayer()
         Assert.Equal(-1, MapPX())
         Assert.Equal(-1, MapPY())
+    End Sub
+
+    <Fact>
+    Sub EnemyCatchingThePlayerEndsTheGameAndTheHiscoreStays()
+        vHiscore = 0
+        Hold(Keys.Right, 4)
+        FramesToCatch()
+        Assert.Equal(FUNC_GAMEOVER, Func)
+        Frames(180)
+        Assert.Equal(FUNC_TITLE, Func)
+        Assert.Equal(-1, MapPX())
+        Func = FUNC_PLAYINIT
+        Frames(2)
+        Assert.Equal(0, vScore)
+        Assert.Equal(10, vHiscore)
+    End Sub
+
+    <Fact>
+    Sub EnemyStaysWhileThereIsNoPlayer()
+        Dim vFrames As Integer = FramesToCatch()
+        Func = FUNC_STAGEINIT
+        Frames(1)
+        ErasePlayer()
+        Frames(100)
+        MakePlayer()
+        Assert.Equal(vFrames, FramesToCatch())
     End Sub
 
     <Fact>
