@@ -49,7 +49,7 @@ Public Class Sprite
               If fHosei = DTRUE Then
                   fY = 0
               Else
-                  fOut = 1
+                  fOut = DTRUE
               End If
           End If
           If fY + fH > SCREEN_H Then
