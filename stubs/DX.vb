@@ -11,7 +11,8 @@ Public Class DX
     ' The keys held down, as the window's key events set them
     Public Shared ReadOnly Held As New HashSet(Of Keys)
     Shared ReadOnly fPads As New Dictionary(Of Keys, Integer) From {
-        {Keys.Down, 1}, {Keys.Left, 2}, {Keys.Right, 4}, {Keys.Up, 8}, {Keys.Space, PAD_INPUT_10}}
+        {Keys.Down, PAD_INPUT_DOWN}, {Keys.Left, PAD_INPUT_LEFT}, {Keys.Right, PAD_INPUT_RIGHT},
+        {Keys.Up, PAD_INPUT_UP}, {Keys.Space, PAD_INPUT_10}}
     Shared ReadOnly fGraphs As New List(Of Image), fSounds As New List(Of String)
     Shared ReadOnly fBack As New Bitmap(640, 480), fG As Graphics = Graphics.FromImage(fBack)
     Shared ReadOnly fFont As New Font(FontFamily.GenericMonospace, 12, GraphicsUnit.Pixel)
